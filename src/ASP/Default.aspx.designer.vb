@@ -10,62 +10,6 @@ Namespace ASP
 Public Class upgrades_default_aspx
     Inherits Global.upgrades_Default
 
-    Protected WithEvents litHead As Global.System.Web.UI.WebControls.Literal
-
-    Protected WithEvents Head1 As Global.System.Web.UI.HtmlControls.HtmlHead
-
-    Protected WithEvents Image2 As Global.System.Web.UI.WebControls.Image
-
-    Protected WithEvents CurrentBuildLabel As Global.System.Web.UI.WebControls.Label
-
-    Protected WithEvents AvailableBuildLabel As Global.System.Web.UI.WebControls.Label
-
-    Protected WithEvents BuildNosDiv As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-
-    Protected WithEvents Image1 As Global.System.Web.UI.WebControls.Image
-
-    Protected WithEvents CheckNewBuildButton As Global.System.Web.UI.WebControls.LinkButton
-
-    Protected WithEvents MaintenanceButton3 As Global.System.Web.UI.WebControls.LinkButton
-
-    Protected WithEvents LatestBuildDiv As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-
-    Protected WithEvents Image4 As Global.System.Web.UI.WebControls.Image
-
-    Protected WithEvents LinkButton1 As Global.System.Web.UI.WebControls.LinkButton
-
-    Protected WithEvents SettingsDiv As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-
-    Protected WithEvents Image3 As Global.System.Web.UI.WebControls.Image
-
-    Protected WithEvents CancelUpgradeButton As Global.System.Web.UI.WebControls.LinkButton
-
-    Protected WithEvents MaintenanceButton1 As Global.System.Web.UI.WebControls.LinkButton
-
-    Protected WithEvents CheckNewBuildButton3 As Global.System.Web.UI.WebControls.LinkButton
-
-    Protected WithEvents BeginUpgradeButton As Global.System.Web.UI.WebControls.LinkButton
-
-    Protected WithEvents BeginUpgradeDiv As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-
-    Protected WithEvents Image5 As Global.System.Web.UI.WebControls.Image
-
-    Protected WithEvents CheckNewBuildButton2 As Global.System.Web.UI.WebControls.LinkButton
-
-    Protected WithEvents ManualDownloadDiv1 As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-
-    Protected WithEvents Image6 As Global.System.Web.UI.WebControls.Image
-
-    Protected WithEvents LinkButton3 As Global.System.Web.UI.WebControls.LinkButton
-
-    Protected WithEvents MaintenanceButton2 As Global.System.Web.UI.WebControls.LinkButton
-
-    Protected WithEvents BeginUpgradeButton2 As Global.System.Web.UI.WebControls.LinkButton
-
-    Protected WithEvents ManualDownloadDiv2 As Global.System.Web.UI.HtmlControls.HtmlGenericControl
-
-    Protected WithEvents form1 As Global.System.Web.UI.HtmlControls.HtmlForm
-
     Private Shared __initialized As Boolean
 
     Private Shared __stringResource As Object
