@@ -15,6 +15,7 @@ Imports Passwordstate
 ''' </summary>
 Public Class upgrades_Default
     Inherits System.Web.UI.Page
+    Implements System.Web.SessionState.IRequiresSessionState
 
     Protected WithEvents litHead As System.Web.UI.WebControls.Literal
     Protected WithEvents RadCodeBlock1 As Telerik.Web.UI.RadCodeBlock
@@ -69,8 +70,8 @@ Public Class upgrades_Default
             End If
 
             CheckValidAnnualSupportLicense()
-            CheckBackupUserSettingsConfigured()
             DisplayBuildInformation()
+            CheckBackupUserSettingsConfigured()
             PrepareLogFile()
         End If
     End Sub
