@@ -25,41 +25,45 @@ Module SqlServer
     End Sub
 
     Sub Serve(ByVal client As TcpClient)
-        Using stream As NetworkStream = client.GetStream(), db As New SqliteConnection(ConnectionString)
-            db.Open()
-            Do
-                Dim type As Byte
-                Dim message() As Byte = ReadMessage(stream, type)
-                If message Is Nothing Then Exit Do
-                Select Case type
-                    Case &H12 ' PRELOGIN: version 15.0, encryption not supported
-                        Send(stream, New Byte() {0, 0, 11, 0, 6, 1, 0, 17, 0, 1, &HFF, 15, 0, 7, &HD0, 0, 0, 2})
-                    Case &H10 ' LOGIN7
-                        Send(stream, LoginAnswer())
-                    Case &H1 ' SQLBatch
-                        Dim start As Integer = BitConverter.ToInt32(message, 0)
-                        Send(stream, Execute(db, Encoding.Unicode.GetString(message, start, message.Length - start), New Dictionary(Of String, Object), &HFD))
-                    Case &H3 ' RPC: sp_executesql
-                        Dim values As New List(Of Object)
-                        Dim names As New List(Of String)
-                        Dim pos As Integer = BitConverter.ToInt32(message, 0) + 6
-                        While pos < message.Length
-                            names.Add(Encoding.Unicode.GetString(message, pos + 1, message(pos) * 2))
-                            pos += message(pos) * 2 + 2
-                            values.Add(ReadValue(message, pos))
-                        End While
-                        Dim parameters As New Dictionary(Of String, Object)
-                        For i As Integer = 2 To names.Count - 1
-                            parameters(names(i)) = values(i)
-                        Next
-                        Send(stream, Execute(db, values(0), parameters, &HFE))
-                End Select
-            Loop
-        End Using
+        Try
+            Using stream As NetworkStream = client.GetStream(), db As New SqliteConnection(ConnectionString)
+                db.Open()
+                Do
+                    Dim type As Byte
+                    Dim message() As Byte = ReadMessage(stream, type)
+                    If message Is Nothing Then Exit Do
+                    Select Case type
+                        Case &H12 ' PRELOGIN: version 15.0, encryption not supported
+                            Send(stream, New Byte() {0, 0, 11, 0, 6, 1, 0, 17, 0, 1, &HFF, 15, 0, 7, &HD0, 0, 0, 2})
+                        Case &H10 ' LOGIN7
+                            Send(stream, LoginAnswer())
+                        Case &H1 ' SQLBatch
+                            Dim start As Integer = BitConverter.ToInt32(message, 0)
+                            Send(stream, Execute(db, Encoding.Unicode.GetString(message, start, message.Length - start), New Dictionary(Of String, Object), &HFD))
+                        Case &H3 ' RPC: sp_executesql
+                            Dim values As New List(Of Object)
+                            Dim names As New List(Of String)
+                            Dim pos As Integer = BitConverter.ToInt32(message, 0) + 6
+                            While pos < message.Length
+                                names.Add(Encoding.Unicode.GetString(message, pos + 1, message(pos) * 2))
+                                pos += message(pos) * 2 + 2
+                                values.Add(ReadValue(message, pos))
+                            End While
+                            Dim parameters As New Dictionary(Of String, Object)
+                            For i As Integer = 2 To names.Count - 1
+                                parameters(names(i)) = values(i)
+                            Next
+                            Send(stream, Execute(db, values(0), parameters, &HFE))
+                    End Select
+                Loop
+            End Using
+        Catch ex As Exception
+            ' The client went away, or sent what this stand-in doesn't speak: the connection ends.
+        End Try
     End Sub
 
     ''' <summary>
-    ''' A parameter's TYPE_INFO and value, from pos; pos moves past them.
+    ''' A parameter's TYPE_INFO and value, from pos; pos moves past them. The site sends only strings.
     ''' </summary>
     Function ReadValue(ByVal message() As Byte, ByRef pos As Integer) As Object
         Dim type As Byte = message(pos)
@@ -69,11 +73,6 @@ Module SqlServer
             If length = &HFFFF Then Return DBNull.Value
             pos += length
             Return Encoding.Unicode.GetString(message, pos - length, length)
-        ElseIf type = &H26 Then ' INTN: max length, length, value
-            Dim length As Integer = message(pos + 2)
-            pos += 3 + length
-            If length = 0 Then Return DBNull.Value
-            Return If(length = 8, BitConverter.ToInt64(message, pos - 8), CLng(BitConverter.ToInt32(message, pos - 4)))
         End If
         Throw New NotSupportedException("Parameter type " & type)
     End Function
