@@ -258,12 +258,18 @@ Public Class upgrades_Default
 
             ' The document is loaded only to prove the server is reachable and returns well-formed
             ' XML. Its content is discarded.
-            Dim xmlReader As XmlTextReader = New XmlTextReader(HttpWebRequest.GetResponse().GetResponseStream())
+            Dim HttpWebResponse As System.Net.WebResponse = HttpWebRequest.GetResponse()
+            Dim xmlReader As XmlTextReader = New XmlTextReader(HttpWebResponse.GetResponseStream())
             ' With no resolver, the response cannot make the parser fetch external DTDs or
             ' entities.
             xmlReader.XmlResolver = Nothing
             Dim xmlDocument As XmlDocument = New XmlDocument()
-            xmlDocument.Load(xmlReader)
+            Try
+                xmlDocument.Load(xmlReader)
+            Finally
+                ' Closing the response frees its connection, whether or not the XML parsed.
+                HttpWebResponse.Close()
+            End Try
             HttpWebRequest = Nothing
             xmlReader = Nothing
             xmlDocument = Nothing
