@@ -233,12 +233,12 @@ Public Class upgrades_Default
         End If
 
         ' An empty ProxyServer value means a direct connection.
-        Dim myString As String = Session("ProxyServer").ToString
+        Dim proxyServer As String = Session("ProxyServer").ToString
         Dim PROXY As Object = Nothing
         Try
-            If myString <> "" Then
+            If proxyServer <> "" Then
                 ' The second argument makes requests to local addresses bypass the proxy.
-                PROXY = New System.Net.WebProxy(myString, True)
+                PROXY = New System.Net.WebProxy(proxyServer, True)
                 PROXY.UseDefaultCredentials = "True"
 
                 ' Explicit credentials are only set when a proxy user name is configured.
@@ -252,7 +252,7 @@ Public Class upgrades_Default
             ' Timeout is in milliseconds, so 20000 is 20 seconds.
             HttpWebRequest.Timeout = 20000
 
-            If myString <> "" Then
+            If proxyServer <> "" Then
                 HttpWebRequest.Proxy = PROXY
             End If
 
